@@ -116,7 +116,7 @@ Public Class DimensionCommands
                 ofmk.Dispose()
 
                 ' These are implicit string-to-number conversions. Empty or non-numeric text
-                ' throws, and the empty Catch then ends the command with nothing committed.
+                ' throws, and the Catch then shows why and ends the command with nothing committed.
                 Dim hanare As Double = Form1Instance.TextBox1.Text
                 Dim hanare2 As Double = Form1Instance.TextBox2.Text
                 ' Label1 holds the pressed direction: 1 right, 2 up, 3 left, 4 down. 0 means no
@@ -213,7 +213,7 @@ Public Class DimensionCommands
 
 
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
         End Using
 
@@ -227,14 +227,13 @@ Public Class DimensionCommands
     ''' <param name="ang">回転角</param>
     Public Function UcsToWcs(ang As Double, pt As Point3d, upt As Point3d) As Point3d
 
-        ' Rotates pt by ang in the XY plane and shifts it by the UCS origin's X and Y, while Z
-        ' passes through unchanged. Example: ang = π/2, pt (1, 0, 0) and origin (10, 5, 0) give
-        ' (10, 6, 0).
+        ' Rotates pt by ang in the XY plane and shifts it by the UCS origin. Example: ang = π/2,
+        ' pt (1, 0, 0) and origin (10, 5, 0) give (10, 6, 0).
         Dim PointArray(2) As Double
 
         PointArray(0) = pt.X * Math.Cos(ang) - pt.Y * Math.Sin(ang) + upt.X
         PointArray(1) = pt.X * Math.Sin(ang) + pt.Y * Math.Cos(ang) + upt.Y
-        PointArray(2) = pt.Z
+        PointArray(2) = pt.Z + upt.Z
 
         UcsToWcs = New Point3d(PointArray(0), PointArray(1), PointArray(2))
     End Function

@@ -47,7 +47,7 @@ Public Class Form1
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         '半角整数設定
-        If e.KeyChar < "0"c Or "9"c < e.KeyChar Then
+        If (e.KeyChar < "0"c Or "9"c < e.KeyChar) And e.KeyChar <> ControlChars.Back Then
             e.Handled = True
         End If
     End Sub

@@ -3,13 +3,14 @@
 
 Friend Module Dialog
 
-    ''' <summary>Calls answer with the next form that shows on this thread; dispose it once done.</summary>
-    Friend Function AnswerNext(answer As Action(Of Form)) As IDisposable
+    ''' <summary>Calls answer with each form that shows on this thread; dispose it once done.</summary>
+    Friend Function AnswerEach(answer As Action(Of Form)) As IDisposable
         Dim timer As New Timer With {.Interval = 50}
+        Dim answered As Form = Nothing
         AddHandler timer.Tick, Sub()
                                    Dim shown = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(form) form.Visible)
-                                   If shown Is Nothing Then Return
-                                   timer.Stop()
+                                   If shown Is Nothing OrElse shown Is answered Then Return
+                                   answered = shown
                                    answer(shown)
                                End Sub
         timer.Start()

@@ -6,7 +6,7 @@ Public Class Form1Tests
 
     Private Shared Function ShownDistances() As String()
         Dim shown As String() = Nothing
-        Using form As New Form1, answer = AnswerNext(Sub(dialog)
+        Using form As New Form1, answer = AnswerEach(Sub(dialog)
                                                           shown = {CType(dialog, Form1).TextBoxText, dialog.Controls("TextBox2").Text}
                                                           dialog.Close()
                                                       End Sub)
@@ -20,7 +20,7 @@ Public Class Form1Tests
         File.Delete(Ini)
         Assert.Equal({"250", "250"}, ShownDistances())
 
-        Using form As New Form1, answer = AnswerNext(Sub(dialog)
+        Using form As New Form1, answer = AnswerEach(Sub(dialog)
                                                           CType(dialog, Form1).TextBoxText = "30"
                                                           dialog.Controls("TextBox2").Text = "40"
                                                           Press(dialog, "Button3")
@@ -33,13 +33,13 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub FirstDistanceRefusesAKeyThatIsNotADigit()
+    Public Sub FirstDistanceTakesDigitsAndBackspaceOnly()
         Using form As New Form1
             Dim textBox = form.Controls("TextBox1")
             textBox.Text = ""
             ' Each key arrives as the window system delivers it, a WM_CHAR message.
             Dim wndProc = GetType(TextBoxBase).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            For Each key In "a7-"
+            For Each key In "a78-" & ControlChars.Back
                 wndProc.Invoke(textBox, {Message.Create(textBox.Handle, &H102, New IntPtr(AscW(key)), IntPtr.Zero)})
             Next
             Assert.Equal("7", textBox.Text)

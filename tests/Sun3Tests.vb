@@ -6,14 +6,14 @@ Public Class Sun3Tests
 
     ''' <summary>
     ''' Types the lines at the host's command line, with the plug-in loaded as AutoCAD loads it;
-    ''' the next dialog gets the first distance 10 and the second 20 before the button is pressed,
-    ''' or is closed where there is no such button. Returns the dimensions the drawing holds.
+    ''' Form1 gets the first distance given and the second 20 before the button is pressed; a message
+    ''' box, or Form1 where there is no button, is closed. Returns the dimensions the drawing holds.
     ''' </summary>
     Private Shared Function Run(lines As String, first As String, button As String) As String()
         Dim output As New StringWriter
         Console.SetIn(New StringReader(lines.Replace("|", vbLf) & vbLf))
         Console.SetOut(output)
-        Using answer = AnswerNext(Sub(dialog)
+        Using answer = AnswerEach(Sub(dialog)
                                       If button = "" OrElse Not TypeOf dialog Is Form1 Then
                                           dialog.Close()
                                           Return
