@@ -75,7 +75,7 @@ Public Class DimensionCommands
                 End If
 
                 pointOpt = New PromptPointOptions(vbLf & "寸法の第１端点を指定:")
-                pointres = myCurEd.GetPoint(Pointopt)
+                pointres = myCurEd.GetPoint(pointOpt)
                 Dim DimPoint1 As Point3d = pointres.Value
                 'MOUSEは座標変換
                 DimPoint1 = UcsToWcs(dAngle, DimPoint1, oldUcsLocation)

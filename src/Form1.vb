@@ -28,8 +28,8 @@ Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'カーソル位置にFormを持っていく
-        Me.left = Windows.Forms.Cursor.Position.X - 65
-        Me.top = Windows.Forms.Cursor.Position.Y - 100
+        Me.Left = Windows.Forms.Cursor.Position.X - 65
+        Me.Top = Windows.Forms.Cursor.Position.Y - 100
 
         TextBox1.Focus()
         'Sun1Class.Formの座標を0
