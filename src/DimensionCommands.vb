@@ -46,19 +46,16 @@ Public Class DimensionCommands
                 Dim dVectorXAxis As Vector3d
                 Dim oldUcsLocation As Point3d
                 Dim dAngle As Double
-                Dim X0 As Vector3d
 
                 '現在座標系のベクトルXの「X,Y」成分からＸ軸とユーザー座標の回転角を求める
                 With oldUcsMatrix.CoordinateSystem3d
-                    dVectorXAxis = New Vector3d(oldUcsMatrix.CoordinateSystem3d.Xaxis.X, oldUcsMatrix.CoordinateSystem3d.Xaxis.Y, oldUcsMatrix.CoordinateSystem3d.Xaxis.Z)
-                    X0 = New Vector3d(1, 0, 0)
+                    dVectorXAxis = .Xaxis
 
                     oldUcsLocation = .Origin
 
-                    ' X0.Y is zero, so this is Atan(Y / X) of the UCS X axis, and adding π when X
-                    ' is negative gives the full angle. When X is zero the division gives infinity
-                    ' and Atan returns ±π/2.
-                    dAngle = Math.Atan((dVectorXAxis.Y - X0.Y) / (dVectorXAxis.X - X0.Y))
+                    ' Atan(Y / X) of the UCS X axis, and adding π when X is negative gives the full
+                    ' angle. When X is zero the division gives infinity and Atan returns ±π/2.
+                    dAngle = Math.Atan(dVectorXAxis.Y / dVectorXAxis.X)
                     If dVectorXAxis.X < 0 Then dAngle = dAngle + Math.PI
                 End With
 
