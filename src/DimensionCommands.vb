@@ -226,13 +226,9 @@ Public Class DimensionCommands
 
         ' Rotates pt by ang in the XY plane and shifts it by the UCS origin. Example: ang = π/2,
         ' pt (1, 0, 0) and origin (10, 5, 0) give (10, 6, 0).
-        Dim PointArray(2) As Double
-
-        PointArray(0) = pt.X * Math.Cos(ang) - pt.Y * Math.Sin(ang) + upt.X
-        PointArray(1) = pt.X * Math.Sin(ang) + pt.Y * Math.Cos(ang) + upt.Y
-        PointArray(2) = pt.Z + upt.Z
-
-        UcsToWcs = New Point3d(PointArray(0), PointArray(1), PointArray(2))
+        UcsToWcs = New Point3d(pt.X * Math.Cos(ang) - pt.Y * Math.Sin(ang) + upt.X,
+                               pt.X * Math.Sin(ang) + pt.Y * Math.Cos(ang) + upt.Y,
+                               pt.Z + upt.Z)
     End Function
 
 End Class
